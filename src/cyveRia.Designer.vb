@@ -111,6 +111,7 @@ Partial Class cyveRia
         '
         'lstHomeseerLog
         '
+        Me.lstHomeseerLog.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawFixed
         Me.lstHomeseerLog.FormattingEnabled = True
         Me.lstHomeseerLog.HorizontalExtent = 2000
         Me.lstHomeseerLog.HorizontalScrollbar = True
@@ -255,7 +256,7 @@ Partial Class cyveRia
         Me.grdEvents.MultiSelect = False
         Me.grdEvents.Name = "grdEvents"
         Me.grdEvents.RowHeadersVisible = False
-        Me.grdEvents.RowTemplate.Height = 15
+        Me.grdEvents.RowTemplate.Height = 20
         Me.grdEvents.Size = New System.Drawing.Size(1750, 595)
         Me.grdEvents.TabIndex = 114
         '
