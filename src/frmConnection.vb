@@ -12,6 +12,7 @@ Public Class frmConnection
             ' Assigning Text fires TextChanged again, so characters are trimmed from the end until
             ' no colon remains: pasting "a:b" leaves "a".
             txtHsComputer.Text = txtHsComputer.Text.Substring(0, txtHsComputer.Text.Length - 1)
+            txtHsComputer.SelectionStart = txtHsComputer.Text.Length
         End If
 
     End Sub

@@ -19,13 +19,17 @@ Public Class StartTests
         Return p
     End Function
 
+    Private Shared Function Starts() As Integer
+        Return Server.Log.ToArray().Count(Function(l) l.LogText Like "cyveRia:T* Started")
+    End Function
+
     <Fact>
-    Public Sub StartConnectsAndQuitEndsIt_SecondStartHandsOver()
+    Public Sub StartConnectsAndQuitEndsIt_SecondStartHandsOver_SettingsUpgradedOnce()
         Dim home As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         Dim output As New StringBuilder
         Dim first As Process = StartCyveRia(home, output)
         Try
-            PumpUntil(Function() Server.Log.ToArray().Any(Function(l) l.LogText Like "cyveRia:T* Started"))
+            PumpUntil(Function() Starts() = 1)
             Dim text As String = output.ToString()
             Assert.Contains("New Version Detected.", text)
             Assert.Contains("cyveRia Configuration Settings stored in folder:", text)
@@ -43,6 +47,14 @@ Public Class StartTests
             Server.Command("quit")
             Assert.True(first.WaitForExit(30000))
             Assert.Contains("Now terminating cyveRia.exe", output.ToString())
+
+            output.Clear()
+            first = StartCyveRia(home, output)
+            PumpUntil(Function() Starts() = 2)
+            Assert.Contains("Connecting to server at 127.0.0.1", output.ToString())
+            Assert.DoesNotContain("New Version Detected.", output.ToString())
+            Server.Command("quit")
+            Assert.True(first.WaitForExit(30000))
         Finally
             If Not first.HasExited Then first.Kill()
         End Try
@@ -62,5 +74,8 @@ Public Class StartTests
         Dim dialog As New frmConnection
         dialog.txtHsComputer.Text = "a:b"
         Assert.Equal("a", dialog.txtHsComputer.Text)
+        dialog.txtHsComputer.Text = "a:"
+        dialog.txtHsComputer.SelectedText = "b"
+        Assert.Equal("ab", dialog.txtHsComputer.Text)
     End Sub
 End Class
