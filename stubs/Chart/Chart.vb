@@ -50,12 +50,13 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             Dim area As Rectangle = ClientRectangle
             area.Inflate(-10, -10)
             Dim axis As Axis = ChartAreas(0).AxisY
+            Dim span As Double = Math.Max(axis.Maximum - axis.Minimum, 1)
             e.Graphics.DrawRectangle(Pens.Gray, area)
             For Each s As Series In Series
                 If s.Points.Count < 2 Then Continue For
                 Dim corners(s.Points.Count - 1) As PointF
                 For i As Integer = 0 To s.Points.Count - 1
-                    Dim fraction As Double = (s.Points(i).YValues(0) - axis.Minimum) / Math.Max(axis.Maximum - axis.Minimum, 1)
+                    Dim fraction As Double = (s.Points(i).YValues(0) - axis.Minimum) / span
                     corners(i) = New PointF(CSng(area.Left + area.Width * i / (s.Points.Count - 1)), CSng(area.Bottom - area.Height * fraction))
                 Next
                 e.Graphics.DrawLines(New Pen(Color.Blue, Math.Max(s.BorderWidth, 1)), corners)
