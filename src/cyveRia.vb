@@ -633,10 +633,10 @@ Public Class cyveRia
         Try
             MyLog("cyveRia Closing")
             Util.hs.WriteLog("cyveRia", "cyveRia Closing")
-            HSPI.bShutDown = True
         Catch ex As Exception
 
         End Try
+        HSPI.bShutDown = True
         Console.WriteLine("ExitcyveRia set bShutdown=True")
 
     End Sub
@@ -657,6 +657,7 @@ Public Class cyveRia
             ' Now draw the text for the listbox item
             ' (behind the text is the listbox item's background color)
             e.Graphics.DrawString(lstHomeseerLog.Items(e.Index).ToString, cFont, cBrush, e.Bounds.X, e.Bounds.Y)
+            If cFont IsNot e.Font Then cFont.Dispose()
         Catch ex As Exception
             MyLog("Exception in lstHomeseerLog_DrawItem")
             MyLog("  Ex: " & ex.Message)
@@ -865,7 +866,7 @@ Public Class cyveRia
 
     Private Sub grdEvents_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles grdEvents.CellMouseEnter
         If grdEvents.Rows.Count < 1 Then Return
-        If e.RowIndex < 1 Then Return
+        If e.RowIndex < 0 Then Return
         If e.ColumnIndex = 5 Or e.ColumnIndex = 1 Then
             grdEvents.ShowCellToolTips = False
         Else
