@@ -50,8 +50,6 @@ Public Class cyveRia
             My.MySettings.Default.UpgradeSettings = False
             My.MySettings.Default.Save()
             MyLog("New Version Detected.  Settings copied from prior version.")
-        Else
-
         End If
 
         ' Create a location file so tenScriptAid can find cyveRia
@@ -138,7 +136,6 @@ Public Class cyveRia
             a = host.Connect("cyveRia", Util.Instance) ' a unique identifier for your plug-in instance
             Console.WriteLine("host connect result: " & a.ToString)
 
-            Util.callback = Util.callback
             Util.hs = host
 
             MyLog("Connected, waiting to be initialized...")
@@ -350,8 +347,6 @@ Public Class cyveRia
 
         Dim sTime As String
         Dim theTime As Date
-
-        Dim sStat() As String = {"", "", "On", "Off", "Dim", "Dim", "", "", "", "", "", "", "", "", "", "", "", "Unknown"}
 
         Dim RowIdx As Integer
         Dim dev As Scheduler.Classes.DeviceClass
@@ -939,7 +934,7 @@ Public Class cyveRia
         End If
 
         ' This adds one point per minute holding that minute's count; the counter is then zeroed.
-        EventsChart.Series(0).Points.AddXY(Now, Util.EventsThisMinute * 1)
+        EventsChart.Series(0).Points.AddXY(Now, Util.EventsThisMinute)
 
         Me.Refresh()
         Util.EventsThisMinute = 0
