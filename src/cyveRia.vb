@@ -368,9 +368,7 @@ Public Class cyveRia
 
                     LogRecordReceived = True
                     btnFreezeLog.Show()
-                    Dim TheText As String
-                    TheText = StringArray(2).ToString
-                    lstHomeseerLog.Items.Add(sTime & " | " & TheText & " | " & StringArray(3))
+                    lstHomeseerLog.Items.Add(sTime & " | " & StringArray(2) & " | " & StringArray(3))
                     ' The oldest entry is dropped so the list never exceeds MaxEvents.
                     If lstHomeseerLog.Items.Count > Util.MaxEvents Then
                         lstHomeseerLog.Items.RemoveAt(0)
@@ -408,7 +406,7 @@ Public Class cyveRia
                     Args(3) = ""
 
                     Args(4) = ""
-                    Args(5) = StringArray(2).ToString
+                    Args(5) = StringArray(2)
 
                     RowIdx = grdEvents.Rows.Add(Args)
                     ' The Tag keeps the arrival time for the tooltip shown in
@@ -442,8 +440,8 @@ Public Class cyveRia
                     ' The old value goes in the Old column as "raw=text". For example, 100 becomes
                     ' "100=" followed by the matching status text, or "100=???" if no pair
                     ' matches.
-                    Args(3) = StringArray(3).ToString & "=" & ParseDeviceValue(ValPtr, CDbl(StringArray(3)))
-                    Args(4) = StringArray(2).ToString & "=" & ParseDeviceValue(ValPtr, CDbl(StringArray(2)))
+                    Args(3) = StringArray(3) & "=" & ParseDeviceValue(ValPtr, CDbl(StringArray(3)))
+                    Args(4) = StringArray(2) & "=" & ParseDeviceValue(ValPtr, CDbl(StringArray(2)))
                     Args(5) = ""
 
                     RowIdx = grdEvents.Rows.Add(Args)
