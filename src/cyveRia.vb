@@ -364,7 +364,7 @@ Public Class cyveRia
 
             EventCode = CInt(StringArray(0))
             Select Case EventCode
-                Case 2 'log entry
+                Case Enums.HSEvent.LOG 'log entry
 
                     LogRecordReceived = True
                     btnFreezeLog.Show()
@@ -382,7 +382,7 @@ Public Class cyveRia
                         lstHomeseerLog.SelectedItems.Clear()
                     End If
 
-                Case 64 'device changed
+                Case Enums.HSEvent.STRING_CHANGE 'device changed
 
                     ' Received is counted and charted before filtering. Processed counts only
                     ' devices that pass ShouldSkip.
@@ -414,7 +414,7 @@ Public Class cyveRia
                     grdEvents.Rows(RowIdx).Cells(0).Tag = Format(Now, "hh:mm:ss")
                     ScrollEventsGrid()
 
-                Case 1024 'device change event
+                Case Enums.HSEvent.VALUE_CHANGE 'device change event
 
                     Util.EventsReceived = Util.EventsReceived + 1
                     AddOneToChartData()
