@@ -534,13 +534,13 @@ Public Class cyveRia
     Private Sub RefreshHsLog()
 
         lstHomeseerLog.Items.Clear()
-        Dim xx() As HomeSeerAPI.LogEntry
+        Dim logEntries() As HomeSeerAPI.LogEntry
         Dim endTime As Date = Now
         ' Only the last hour of log entries is retrieved.
         Dim startTime As Date = DateAdd(DateInterval.Hour, -1, Now)
-        xx = Util.hs.GetLog_Date(startTime, endTime)
+        logEntries = Util.hs.GetLog_Date(startTime, endTime)
 
-        For Each lr As HomeSeerAPI.LogEntry In xx
+        For Each lr As HomeSeerAPI.LogEntry In logEntries
             lstHomeseerLog.Items.Add(Format(lr.LogTime, "mm: ss") & " | " & lr.LogType & " | " & lr.LogText)
         Next
 
