@@ -1,6 +1,5 @@
 Imports System
 Imports System.Collections.Generic
-Imports System.Collections.Queue
 
 Imports HomeSeerAPI
 
